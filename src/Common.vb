@@ -9,7 +9,7 @@ Module Common
     Public AppName As String = Assembly.GetExecutingAssembly.GetName().Name
     Public AppMajorVer As String = Assembly.GetExecutingAssembly.GetName().Version.Major
     Public AppMinorVer As String = Assembly.GetExecutingAssembly.GetName().Version.Minor
-    Public AppPath As String = Path.GetDirectoryName(Assembly.GetExecutingAssembly.GetName().CodeBase)
+    Public AppPath As String = Path.GetDirectoryName(New Uri(Assembly.GetExecutingAssembly.GetName().CodeBase).LocalPath)
 
     Public SupportEmail As String = "support@vendor.example"
 
