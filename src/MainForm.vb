@@ -298,7 +298,7 @@ Public Class MainForm
                 result = myAbout.ShowDialog()
 
                 If (result = Windows.Forms.DialogResult.Cancel) And (iDays <= 0) Then
-                    Application.Exit()
+                    Application.ExitThread()
                     Exit Sub
                 ElseIf result = Windows.Forms.DialogResult.OK Then
                     msLicenseInfo = "Valid"
