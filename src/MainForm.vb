@@ -351,7 +351,7 @@ Public Class MainForm
                 sImageFile = Choose(iCounter, "priority_low.png", "priority_normal.png", "priority_high.png", "completed.png", "mail.png")
 
                 AppPath = Common.AppPath
-                Dim myImage As System.Drawing.Image = New System.Drawing.Bitmap(AppPath & "\" & sImageFile)
+                Dim myImage As System.Drawing.Image = New System.Drawing.Bitmap(Path.Combine(AppPath, sImageFile))
                 ImageList1.Images.Add(myImage)
             Next
         Catch ex As Exception

@@ -3,8 +3,11 @@ Public Class StartTests
     <Fact>
     Public Sub StartOpensTheLastListWithCaptionAndCounts()
         NewList("Milk|2|l|2|True", "Bread|1||1|False")
+        SetSetting("ColWidth", "100:050:060")
         Run(Sub()
                 Assert.Equal("ShoppingList - Test", App.Text)
+                Assert.Equal(5, App.ImageList1.Images.Count)
+                Assert.Equal({100, 50, 60}, App.lvwNotes.Columns.Cast(Of ColumnHeader).Take(3).Select(Function(c) c.Width))
                 Assert.Equal({"Milk 2 l", "Bread 1 "}, Rows())
                 Assert.Equal("Active:1", App.LblActive.Text)
                 Assert.Equal("Total: 2", App.LblTotal.Text)
