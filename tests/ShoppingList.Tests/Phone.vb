@@ -11,6 +11,7 @@ Friend Module Phone
 
     Friend Folder As String
     Friend App As MainForm
+    Private Waiting As Boolean
 
     Friend Sub Fresh()
         Folder = Path.Combine(Path.GetTempPath(), "shoppinglist-test-" & Guid.NewGuid.ToString("N"))
@@ -72,6 +73,23 @@ Friend Module Phone
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(App.lvwNotes, New Object() {New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>Lets the program run until the condition holds, or five seconds have passed.</summary>
+    Friend Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim tEnd As Date = Now.AddSeconds(5)
+        Waiting = True
+        Do Until condition() OrElse Now > tEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Waiting = False
+    End Sub
+
+    ''' <summary>Types a name into the file dialog on top and presses its left soft key.</summary>
+    Friend Sub Choose(ByVal sName As String)
+        Top(Of FrmFileDialog)().TxtName.Text = sName
+        Top(Of FrmFileDialog)().mnuDone.PerformClick()
+    End Sub
+
     ''' <summary>
     ''' Starts the program's MainForm and works the steps; fails with the first failing step. A step
     ''' is posted to the form on top, not run in the timer's tick, so that the timer goes on
@@ -85,7 +103,7 @@ Friend Module Phone
         Dim posted As Boolean = False
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
-                                   If posted OrElse Top() Is Nothing Then Exit Sub
+                                   If posted OrElse Waiting OrElse Top() Is Nothing Then Exit Sub
                                    idle += 1
                                    If queue.Count = 0 And idle < 50 Then Exit Sub
                                    If queue.Count = 0 Then failure = New Exception("Left open: " & Top().Text)
