@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Asks for a file name in the phone's data folder, where the default list lives. The files of
 ''' the given type are listed; choosing one puts its name in the name box.

@@ -2,7 +2,6 @@
 ' had off the phone. Only what ShoppingList calls. The phone's SMS inbox is a folder (PHONE_SMS_INBOX,
 ' else ~/.phone/sms): each file is one message, its first line the sender's name, the rest the body,
 ' its time the time received. A message that was handled and kept is renamed to end in ".read".
-Imports System.IO
 
 Public Class SmsMessage
     Public Body As String
@@ -51,12 +50,14 @@ Namespace MessageInterception
     ''' A rule stored by EnableApplicationLauncher outlives the program: it is a file named after
     ''' the rule in the inbox's "rules" folder. While MessageReceived has a handler, a timer on the
     ''' UI thread looks at the inbox and raises it once for each message that meets the condition.
+    ''' One interceptor watches for a rule name: the one that stored or read the rule last.
     ''' </summary>
     Public Class MessageInterceptor
         Public InterceptionAction As InterceptionAction
         Public MessageCondition As New MessageCondition
         Public Event MessageReceived As MessageInterceptorEventHandler
         Private msRuleName As String
+        Private Shared Watching As New Dictionary(Of String, MessageInterceptor)
         Private WithEvents mTimer As New Windows.Forms.Timer With {.Interval = 500, .Enabled = True}
 
         Public Sub New()
@@ -67,7 +68,7 @@ Namespace MessageInterception
             InterceptionAction = [Enum].Parse(GetType(InterceptionAction), sLines(0))
             MessageCondition.CaseSensitive = CBool(sLines(1))
             MessageCondition.ComparisonValue = sLines(2)
-            msRuleName = ruleName
+            Watch(ruleName)
         End Sub
 
         Public Shared Function Inbox() As String
@@ -87,6 +88,12 @@ Namespace MessageInterception
         Public Sub EnableApplicationLauncher(ByVal ruleName As String)
             Directory.CreateDirectory(Path.GetDirectoryName(RuleFile(ruleName)))
             File.WriteAllLines(RuleFile(ruleName), New String() {InterceptionAction.ToString, MessageCondition.CaseSensitive.ToString, MessageCondition.ComparisonValue})
+            Watch(ruleName)
+        End Sub
+
+        Private Sub Watch(ByVal ruleName As String)
+            If Watching.ContainsKey(ruleName) Then Watching(ruleName).mTimer.Enabled = False
+            Watching(ruleName) = Me
             msRuleName = ruleName
         End Sub
 

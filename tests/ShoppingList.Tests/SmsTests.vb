@@ -1,0 +1,67 @@
+Public Class SmsTests
+
+    ''' <summary>An SMS arrives in the phone's inbox.</summary>
+    Private Shared Function Sms(ByVal sFrom As String, ByVal sBody As String) As String
+        Dim sFile As String = Path.Combine(Folder, "sms", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(Path.GetDirectoryName(sFile))
+        File.WriteAllText(sFile, sFrom & vbLf & sBody & vbLf)
+        Return sFile
+    End Function
+
+    Private Shared Sub SetSms(ByVal bEnable As Boolean, ByVal sKeyWord As String, ByVal bDelete As Boolean)
+        Dim f As Options = Top(Of Options)()
+        f.ChkEnable.Checked = bEnable
+        f.TxtKeyWord.Text = sKeyWord
+        f.ChkDeleteMsg.Checked = bDelete
+        f.mnuDone.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub SmsWithTheKeywordAddsItsItemsAndTheRuleOutlivesTheProgram()
+        NewList()
+        Dim sAnna As String = Nothing, sOther As String = Nothing, sBen As String = Nothing
+        Run(Sub() App.mnuOptions.PerformClick(),
+            Sub() SetSms(True, " ", False),
+            Sub()
+                Assert.StartsWith("Please enter some keyword", Message())
+                Answer("OK")
+            End Sub,
+            Sub() SetSms(True, "shop4", False),
+            Sub()
+                sAnna = Sms("Anna", "shop4 milk 2 l !, fresh bread!!")
+                sOther = Sms("Carl", "see you at 4!!")
+                WaitFor(Function() Rows().Length = 2)
+            End Sub,
+            Sub()
+                Assert.Equal({"fresh bread 1 ", "milk 2 l"}, Rows())
+                Assert.Equal({"1", "2"}, App.lvwNotes.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+                Assert.StartsWith("Added from SMS sent by Anna on ", App.lvwNotes.Items(0).SubItems(3).Text)
+                Assert.Equal(4, App.lvwNotes.Items(0).ImageIndex)
+                Assert.Equal("Total: 2", App.LblTotal.Text)
+                Assert.True(File.Exists(sAnna & ".read"))
+                Assert.True(File.Exists(sOther))
+            End Sub,
+            Sub() App.mnuMenuExit.PerformClick())
+        Assert.Equal(2, New ApplicationData(Folder & "\Test.spl").GetCount)
+
+        Run(Sub() App.mnuOptions.PerformClick(),
+            Sub()
+                Assert.True(Top(Of Options)().ChkEnable.Checked)
+                Assert.Equal("shop4", Top(Of Options)().TxtKeyWord.Text)
+                SetSms(True, "shop4", True)
+            End Sub,
+            Sub()
+                sBen = Sms("Ben", "SHOP4 eggs 6!!")
+                WaitFor(Function() Rows().Length = 3)
+            End Sub,
+            Sub()
+                Assert.Equal("eggs 6 ", Rows()(0))
+                Assert.False(File.Exists(sBen) Or File.Exists(sBen & ".read"))
+                App.mnuOptions.PerformClick()
+            End Sub,
+            Sub() SetSms(False, "", False),
+            Sub() App.mnuMenuExit.PerformClick())
+        Assert.False(Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptor.IsApplicationLauncherEnabled("WeltaDor.ShoppingList"))
+    End Sub
+
+End Class
