@@ -93,6 +93,25 @@ Public Class FileTests
     End Sub
 
     <Fact>
+    Public Sub ImportReadsQuotesNumbersAndWordsByTheFieldRules()
+        NewList()
+        File.WriteAllLines("/Application Data/" & msName & ".csv", {
+            """Soap"",""x"",""bar"",""0"",""5"",""for hands""",
+            "Tea,2,box,yes,low",
+            """Jam"",,,"""",high",
+            "Oil,1,l,TRUE,normal"})
+        Run(Sub() App.mnuImport.PerformClick(),
+            Sub() Choose(msName),
+            Sub()
+                Assert.Equal("4 records imported successfully!", Top(Of Progress)().LblResult.Text)
+                Top(Of Progress)().MenuItem1.PerformClick()
+            End Sub,
+            Sub() App.Close())
+        Dim rows() As String = New ApplicationData(Folder & "\Test.spl").DataSet.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Skip(1))).ToArray
+        Assert.Equal({"Soap|1|bar|1|for hands|False", "Tea|2|box|0||False", "Jam|1||2||True", "Oil|1|l|1||True"}, rows)
+    End Sub
+
+    <Fact>
     Public Sub HelpPagesOpenThroughXdgOpen()
         NewList()
         File.WriteAllText(Folder & "/xdg-open", "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & Folder & "/opened""" & vbLf)

@@ -64,4 +64,21 @@ Public Class SmsTests
         Assert.False(Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptor.IsApplicationLauncherEnabled("WeltaDor.ShoppingList"))
     End Sub
 
+    <Fact>
+    Public Sub SmsWordsGiveNameQuantityUnitAndPriorityAndNeedTheEndMark()
+        NewList()
+        Run(Sub() App.mnuOptions.PerformClick(),
+            Sub() SetSms(True, "shop4", True),
+            Sub()
+                Sms("Anna", "shop4 rice 1 kg, green tea 2 box !, soap !")
+                Sms("Anna", "Shop4: rice 1 kg, green tea 2 box !, soap !, milk!!")
+                WaitFor(Function() Rows().Length = 4)
+            End Sub,
+            Sub()
+                Assert.Equal({"milk 1 ", "soap 1 ", "green tea 2 box", "rice 1 kg"}, Rows())
+                Assert.Equal({"1", "2", "2", "1"}, App.lvwNotes.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+            End Sub,
+            Sub() App.Close())
+    End Sub
+
 End Class
