@@ -4,28 +4,13 @@ Public Class FavoritesTests
     Public Sub AddAllAsksOnceAboutDuplicatesAndAddSelectedAsksByName()
         NewList("Milk|2|l|2|True", "Bread|1||1|True")
         Run(Sub() App.MnuAddAllToFavorites.PerformClick(),
-            Sub()
-                Assert.Equal("All items added to Favorites!", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("All items added to Favorites!", "OK"),
             Sub() App.MnuAddAllToFavorites.PerformClick(),
-            Sub()
-                Assert.StartsWith("One or more entries already exist", Message())
-                Answer("No")
-            End Sub,
-            Sub()
-                Assert.Equal("All items added to Favorites!", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("One or more entries already exist", "No"),
+            Sub() Reply("All items added to Favorites!", "OK"),
             Sub() App.MnuAddSelectedToFavorites.PerformClick(),
-            Sub()
-                Assert.Equal("'Milk' already exist in Favorites! Do you want to add again?", Message())
-                Answer("Yes")
-            End Sub,
-            Sub()
-                Assert.Equal("Selected item was added to Favorites!", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("'Milk' already exist in Favorites! Do you want to add again?", "Yes"),
+            Sub() Reply("Selected item was added to Favorites!", "OK"),
             Sub() App.Close())
         Dim favorites As New ApplicationData(gsMasterDataFile)
         Assert.Equal({"Milk", "Bread", "Milk"}, favorites.DataSet.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("description")))

@@ -20,10 +20,7 @@ Public Class FileTests
         NewList("Milk|2|l|2|True")
         Run(Sub() App.mnuNew.PerformClick(),
             Sub() Top(Of FrmFileDialog)().mnuDone.PerformClick(),
-            Sub()
-                Assert.Equal("Enter a name!", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("Enter a name!", "OK"),
             Sub() Choose(msName),
             Sub()
                 Assert.Equal("ShoppingList - " & msName, App.Text)
@@ -70,10 +67,7 @@ Public Class FileTests
             End Sub,
             Sub() App.mnuExport.PerformClick(),
             Sub() Choose(msName),
-            Sub()
-                Assert.Equal("File already exists! Please try with a different name!", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("File already exists! Please try with a different name!", "OK"),
             Sub() App.mnuMenuDeleteAll.PerformClick(),
             Sub() Answer("Yes"),
             Sub() App.mnuImport.PerformClick(),

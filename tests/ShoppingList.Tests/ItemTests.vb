@@ -5,10 +5,7 @@ Public Class ItemTests
         NewList()
         Run(Sub() Press(Keys.D6),
             Sub() Top(Of EditForm)().mnuSave.PerformClick(),
-            Sub()
-                Assert.Equal("Enter some description!", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("Enter some description!", "OK"),
             Sub()
                 Dim f As EditForm = Top(Of EditForm)()
                 f.CboDesc.Focus()
@@ -21,10 +18,7 @@ Public Class ItemTests
                 f.TxtQty.Text = "two"
                 f.mnuSave.PerformClick()
             End Sub,
-            Sub()
-                Assert.StartsWith("Enter a valid number", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("Enter a valid number", "OK"),
             Sub()
                 Dim f As EditForm = Top(Of EditForm)()
                 f.TxtQty.Text = "2"
@@ -129,22 +123,22 @@ Public Class ItemTests
     Public Sub DeleteSelectedCompletedAndAllAskFirst()
         NewList("Milk|2|l|2|True", "Bread|1||1|False", "Eggs|6||1|True")
         Run(Sub() App.mnuDeleteSelected.PerformClick(),
-            Sub() Answer("No"),
+            Sub() Reply("The selected entry will be deleted!", "No"),
             Sub()
                 Assert.Equal(3, Rows().Length)
                 App.mnuDeleteSelected.PerformClick()
             End Sub,
-            Sub() Answer("Yes"),
+            Sub() Reply("The selected entry will be deleted!", "Yes"),
             Sub()
                 Assert.Equal({"Eggs 6 ", "Bread 1 "}, Rows())
                 App.mnuDeleteCompleted.PerformClick()
             End Sub,
-            Sub() Answer("Yes"),
+            Sub() Reply("ALL completed entries will be deleted!", "Yes"),
             Sub()
                 Assert.Equal({"Eggs 6 "}, Rows())
                 App.mnuMenuDeleteAll.PerformClick()
             End Sub,
-            Sub() Answer("Yes"),
+            Sub() Reply("ALL entries shown here will be deleted!", "Yes"),
             Sub() Assert.Equal("Total: 0", App.LblTotal.Text),
             Sub() App.Close())
         Assert.Equal(0, New ApplicationData(Folder & "\Test.spl").GetCount)

@@ -56,6 +56,12 @@ Friend Module Phone
         Return f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
     End Function
 
+    ''' <summary>Checks the start of the message box's text and presses one of its buttons.</summary>
+    Friend Sub Reply(ByVal sText As String, ByVal sButton As String)
+        Assert.StartsWith(sText, Message())
+        Answer(sButton)
+    End Sub
+
     ''' <summary>Presses a button of the message box on top.</summary>
     Friend Sub Answer(ByVal sButton As String)
         Top().Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = sButton).PerformClick()

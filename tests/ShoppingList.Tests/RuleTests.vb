@@ -34,10 +34,7 @@ Public Class RuleTests
         Run(Sub() App.MnuAddSelectedToFavorites.PerformClick(),
             Sub() Answer("OK"),
             Sub() App.MnuAddSelectedToFavorites.PerformClick(),
-            Sub()
-                Assert.Equal("'Baker's bread' already exist in Favorites! Do you want to add again?", Message())
-                Answer("No")
-            End Sub,
+            Sub() Reply("'Baker's bread' already exist in Favorites! Do you want to add again?", "No"),
             Sub() App.Close())
         Assert.Equal(1, New ApplicationData(gsMasterDataFile).GetCount)
     End Sub

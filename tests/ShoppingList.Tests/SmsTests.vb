@@ -22,10 +22,7 @@ Public Class SmsTests
         Dim sAnna As String = Nothing, sOther As String = Nothing, sBen As String = Nothing
         Run(Sub() App.mnuOptions.PerformClick(),
             Sub() SetSms(True, " ", False),
-            Sub()
-                Assert.StartsWith("Please enter some keyword", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("Please enter some keyword", "OK"),
             Sub() SetSms(True, "shop4", False),
             Sub()
                 sAnna = Sms("Anna", "shop4 milk 2 l !, fresh bread!!")

@@ -60,18 +60,12 @@ Public Class StartTests
                 Assert.True(Top(Of About)().PanelUnlock.Visible)
                 Top(Of About)().mnuDone.PerformClick()
             End Sub,
-            Sub()
-                Assert.Equal("Please enter a valid key!", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("Please enter a valid key!", "OK"),
             Sub()
                 Top(Of About)().TxtUnlock.Text = "1234ABCD"
                 Top(Of About)().mnuDone.PerformClick()
             End Sub,
-            Sub()
-                Assert.Equal("Please enter a valid key!", Message())
-                Answer("OK")
-            End Sub,
+            Sub() Reply("Please enter a valid key!", "OK"),
             Sub()
                 Assert.True(Top(Of About)().PanelUnlock.Visible)
                 Top(Of About)().MenuItem1.PerformClick()
