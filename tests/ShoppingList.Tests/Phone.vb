@@ -77,6 +77,14 @@ Friend Module Phone
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(App.lvwNotes, New Object() {New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>After a failure, closes the form on top, one a tick, until the program ends.</summary>
+    Private Sub Quit()
+        Try
+            If Top() Is Nothing Then Application.ExitThread() Else Top().Close()
+        Catch ex As Exception
+        End Try
+    End Sub
+
     ''' <summary>Lets the program run until the condition holds, or five seconds have passed.</summary>
     Friend Sub WaitFor(ByVal condition As Func(Of Boolean))
         Dim tEnd As Date = Now.AddSeconds(5)
@@ -107,23 +115,29 @@ Friend Module Phone
         Dim posted As Boolean = False
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
-                                   If posted OrElse Waiting OrElse Top() Is Nothing Then Exit Sub
                                    idle += 1
+                                   If idle > 100 And failure Is Nothing Then failure = New Exception("Stuck at: " & Top()?.Text)
+                                   If failure IsNot Nothing Then
+                                       Quit()
+                                       Exit Sub
+                                   End If
+                                   If posted OrElse Waiting OrElse Top() Is Nothing Then Exit Sub
                                    If queue.Count = 0 And idle < 50 Then Exit Sub
-                                   If queue.Count = 0 Then failure = New Exception("Left open: " & Top().Text)
-                                   Dim stepNow As Action = If(queue.Count = 0, AddressOf Application.ExitThread, queue.Dequeue())
+                                   If queue.Count = 0 Then
+                                       failure = New Exception("Left open: " & Top().Text)
+                                       Exit Sub
+                                   End If
+                                   Dim stepNow As Action = queue.Dequeue()
                                    idle = 0
                                    posted = True
-                                   Top().BeginInvoke(New MethodInvoker(Sub()
-                                                                           posted = False
-                                                                           Try
-                                                                               stepNow()
-                                                                           Catch ex As Exception
-                                                                               If failure Is Nothing Then failure = ex
-                                                                               queue.Clear()
-                                                                               Application.ExitThread()
-                                                                           End Try
-                                                                       End Sub))
+                                   App.BeginInvoke(New MethodInvoker(Sub()
+                                                                         posted = False
+                                                                         Try
+                                                                             stepNow()
+                                                                         Catch ex As Exception
+                                                                             If failure Is Nothing Then failure = ex
+                                                                         End Try
+                                                                     End Sub))
                                End Sub
         timer.Start()
         Application.Run(App)
