@@ -113,8 +113,10 @@ Friend Module Phone
         Dim failure As Exception = Nothing
         Dim idle As Integer = 0
         Dim posted As Boolean = False
+        Dim seen As New List(Of Form)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
+                                   seen.AddRange(Application.OpenForms.Cast(Of Form).Except(seen).ToArray)
                                    idle += 1
                                    If idle > 100 And failure Is Nothing Then failure = New Exception("Stuck at: " & Top()?.Text)
                                    If failure IsNot Nothing Then
@@ -142,6 +144,13 @@ Friend Module Phone
         timer.Start()
         Application.Run(App)
         timer.Dispose()
+        ' Dialogs go before the forms that own them; left to the finalizer, they touch a disposed owner.
+        For Each f As Form In Enumerable.Reverse(seen)
+            Try
+                f.Dispose()
+            Catch ex As Exception
+            End Try
+        Next
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
