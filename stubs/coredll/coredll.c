@@ -50,19 +50,18 @@ int RegCloseKey(int hKey)
     return 0;
 }
 
-/* Finds "key TAB name TAB" in the file; copies the value (without newline) into out. */
+/* Finds the line that starts "key TAB name TAB"; copies the value (without newline) into out. */
 static int find_value(const char *key, const char *name, char *out, size_t size)
 {
-    char line[4096];
-    size_t n = strlen(key) + strlen(name) + 2;
+    char line[4096], prefix[2048];
     int found = 0;
     FILE *f = fopen(registry_file(), "r");
     if (!f) return 0;
+    snprintf(prefix, sizeof prefix, "%s\t%s\t", key, name);
     while (!found && fgets(line, sizeof line, f)) {
-        if (strncmp(line, key, strlen(key)) || line[strlen(key)] != '\t'
-            || strncmp(line + strlen(key) + 1, name, strlen(name)) || line[n - 1] != '\t') continue;
+        if (strncmp(line, prefix, strlen(prefix))) continue;
         line[strcspn(line, "\n")] = 0;
-        snprintf(out, size, "%s", line + n);
+        snprintf(out, size, "%s", line + strlen(prefix));
         found = 1;
     }
     fclose(f);
