@@ -15,6 +15,12 @@ Public Class FileTests
         Top(Of EditForm)().mnuSave.PerformClick()
     End Sub
 
+    ''' <summary>Checks the result that the Progress form shows and presses its Done.</summary>
+    Private Shared Sub Finished(ByVal sResult As String)
+        Assert.Equal(sResult, Top(Of Progress)().LblResult.Text)
+        Top(Of Progress)().MenuItem1.PerformClick()
+    End Sub
+
     <Fact>
     Public Sub NewOpenAndSaveAsGoThroughTheFileDialog()
         NewList("Milk|2|l|2|True")
@@ -61,10 +67,7 @@ Public Class FileTests
         NewList("Milk|2|l|2|True", "Bread|1||1|False")
         Run(Sub() App.mnuExport.PerformClick(),
             Sub() Choose(msName),
-            Sub()
-                Assert.Equal("2 records exported sucessfully!", Top(Of Progress)().LblResult.Text)
-                Top(Of Progress)().MenuItem1.PerformClick()
-            End Sub,
+            Sub() Finished("2 records exported sucessfully!"),
             Sub() App.mnuExport.PerformClick(),
             Sub() Choose(msName),
             Sub() Reply("File already exists! Please try with a different name!", "OK"),
@@ -77,10 +80,7 @@ Public Class FileTests
                 App.mnuImport.PerformClick()
             End Sub,
             Sub() Choose(msName),
-            Sub()
-                Assert.Equal("2 records imported successfully!", Top(Of Progress)().LblResult.Text)
-                Top(Of Progress)().MenuItem1.PerformClick()
-            End Sub,
+            Sub() Finished("2 records imported successfully!"),
             Sub() Assert.Equal({"Milk 2 l", "Bread 1 "}, Rows()),
             Sub() App.Close())
         Assert.Equal({"""Milk"",""2"",""l"",""True"",""2"",""""", """Bread"",""1"","""",""False"",""1"","""""}, File.ReadAllLines("/Application Data/" & msName & ".csv"))
@@ -96,10 +96,7 @@ Public Class FileTests
             "Oil,1,l,TRUE,normal"})
         Run(Sub() App.mnuImport.PerformClick(),
             Sub() Choose(msName),
-            Sub()
-                Assert.Equal("4 records imported successfully!", Top(Of Progress)().LblResult.Text)
-                Top(Of Progress)().MenuItem1.PerformClick()
-            End Sub,
+            Sub() Finished("4 records imported successfully!"),
             Sub() App.Close())
         Dim rows() As String = New ApplicationData(Folder & "\Test.spl").DataSet.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray.Skip(1))).ToArray
         Assert.Equal({"Soap|1|bar|1|for hands|False", "Tea|2|box|0||False", "Jam|1||2||True", "Oil|1|l|1||True"}, rows)
