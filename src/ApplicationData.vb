@@ -46,8 +46,10 @@ Public Class ApplicationData
         ' Fill table if data file exists
         Try
             ds.ReadXml(xmlApplicationData)
-        Catch except As Exception
+        Catch except As FileNotFoundException
             ' File may not exist yet. Not an error
+        Catch except As Exception
+            MsgBox("Can't read '" + xmlApplicationData + "'! " + except.Message, MsgBoxStyle.Exclamation, "Error")
         End Try
 
         Return ds
@@ -67,8 +69,10 @@ Public Class ApplicationData
 
         Try
             dsGivenSet.ReadXml(xmlFile)
-        Catch
+        Catch except As FileNotFoundException
             ' File may not exist yet. Not an error
+        Catch except As Exception
+            MsgBox("Can't read '" + xmlFile + "'! " + except.Message, MsgBoxStyle.Exclamation, "Error")
         End Try
 
         Return dsGivenSet
@@ -127,7 +131,7 @@ Public Class ApplicationData
             If bSaveFile Then
                 ds.WriteXml(xmlApplicationData)
             End If
-            Return dRow("id")
+            Return dtRow("id")
         Catch except As Exception
             MsgBox(except.Message, MsgBoxStyle.Exclamation, "Error")
             Return -1

@@ -53,13 +53,12 @@ Public Class EditForm
     End Sub
 
     Private Sub EditForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ParentForm.Show()
+        ParentForm?.Show()
     End Sub
 
     Private Sub EditForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Load hides ParentForm and Closing shows it again, so ParentForm must be set through the
-        ' constructor that takes it.
-        ParentForm.Hide()
+        ' Load hides ParentForm, when the constructor was given one, and Closing shows it again.
+        ParentForm?.Hide()
         ' Index 1 is "Normal" in the designer's Low/Normal/High list.
         If CboPriority.SelectedIndex = -1 Then CboPriority.SelectedIndex = 1
         ' The form's caption, "Add" or "Edit", serves as the mode flag.

@@ -38,16 +38,15 @@ Partial Public Class ListForm
     End Sub
 
     Private Sub ListForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ' Load and Closing both use ParentForm, so this form must be built with the constructor
-        ' that takes it.
-        ParentForm.Show()
+        ' Load and Closing both use ParentForm when the constructor was given one.
+        ParentForm?.Show()
     End Sub
 
     Private Sub ListForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim sMessage As String
 
         'Hide the parent form
-        ParentForm.Hide()
+        ParentForm?.Hide()
 
         'Populate the listview from the data file
         Call PopulateListView(True)
@@ -146,6 +145,7 @@ Partial Public Class ListForm
                             lvwList.Items.Remove(lvwList.FocusedItem)
                         End If
                     Catch ex As Exception
+                        MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Error")
                     End Try
                     Cursor.Current = Cursors.Default
                 End If

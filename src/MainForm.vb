@@ -110,7 +110,8 @@ Public Class MainForm
                 Try
                     ' Only the rows currently shown are deleted. Each one is removed without
                     ' saving, the file is written once after the loop, and a failure on one row is
-                    ' reported without stopping the rest.
+                    ' reported without stopping the rest. The list is then rebuilt from the data, so
+                    ' a row that failed stays in it.
                     For Each myItem As ListViewItem In lvwNotes.Items
 
                         If Not appData.Delete(CInt(myItem.SubItems(6).Text), False) Then
@@ -119,7 +120,7 @@ Public Class MainForm
                     Next
 
                     appData.SaveFile()
-                    lvwNotes.Items.Clear()
+                    PopulateListView(False)
                     DisplayLabel(-1)
                     SelectListItem()
                 Catch ex As Exception
@@ -150,6 +151,7 @@ Public Class MainForm
                             DisplayLabel(-1)
                         End If
                     Catch ex As Exception
+                        MessageBox.Show(ex.Message)
                     End Try
 
                     System.Windows.Forms.Cursor.Current = Cursors.Default
@@ -702,11 +704,11 @@ Public Class MainForm
                                             myRow.Active = False
                                         End If
                                     ' Priority must stay within 0 to 2 because it doubles as the
-                                    ' icon index. Numbers above 2, and words other than
+                                    ' icon index. Numbers outside 0 to 2, and words other than
                                     ' low/normal/high, become 1 (normal).
                                     Case 4
                                         If IsNumeric(sField) Then
-                                            If Convert.ToInt32(sField) > 2 Then
+                                            If Convert.ToInt32(sField) > 2 Or Convert.ToInt32(sField) < 0 Then
                                                 myRow.Priority = 1
                                             Else
                                                 myRow.Priority = CType(sField, Int16)
@@ -729,6 +731,7 @@ Public Class MainForm
                         Try
                             iResult = appData.Add(myRow, False)
                         Catch ex As Exception
+                            iResult = -1
                         End Try
 
                         If iResult >= 0 Then
@@ -1007,14 +1010,15 @@ Public Class MainForm
 
             If result = Windows.Forms.DialogResult.Yes AndAlso myForm.FilePath <> String.Empty Then
                 ' This copies the file as it is on disk and then switches to the copy. File.Copy
-                ' without overwrite throws if the target exists, and the catch then leaves the
-                ' current file unchanged.
+                ' without overwrite throws if the target exists, and the catch then tells why and
+                ' leaves the current file unchanged.
                 System.IO.File.Copy(msCurrentDataFile, myForm.FilePath)
                 msCurrentDataFile = myForm.FilePath
                 SetFormCaption()
             End If
             lvwNotes.Focus()
         Catch ex As Exception
+            MessageBox.Show("Error in saving file! " & ex.Message, AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         End Try
 
     End Sub
@@ -1278,14 +1282,12 @@ Public Class MainForm
                 If (sOperation = "complete" And miShowType = ShowType.Active) Or (sOperation = "activate" And miShowType = ShowType.Completed) Then
                     lvwNotes.Items.Remove(lvwNotes.FocusedItem)
                 Else
-                    If mbUseIcons Then
-                        If sOperation = "complete" Then
-                            lvwNotes.FocusedItem.ImageIndex = miCompletedIcon
-                            lvwNotes.FocusedItem.SubItems(4).Text = "False"
-                        Else
-                            lvwNotes.FocusedItem.ImageIndex = CType(lvwNotes.FocusedItem.SubItems(5).Text, Int32)
-                            lvwNotes.FocusedItem.SubItems(4).Text = "True"
-                        End If
+                    If sOperation = "complete" Then
+                        If mbUseIcons Then lvwNotes.FocusedItem.ImageIndex = miCompletedIcon
+                        lvwNotes.FocusedItem.SubItems(4).Text = "False"
+                    Else
+                        If mbUseIcons Then lvwNotes.FocusedItem.ImageIndex = CType(lvwNotes.FocusedItem.SubItems(5).Text, Int32)
+                        lvwNotes.FocusedItem.SubItems(4).Text = "True"
                     End If
 
                     Dim iIndex As Int32 = lvwNotes.FocusedItem.Index
@@ -1505,6 +1507,7 @@ Public Class MainForm
                     msKeyWord = myForm.TxtKeyWord.Text.Trim
 
                     Try
+                        If Not IsNothing(mInterceptor) Then mInterceptor.Dispose()
                         mInterceptor = New MessageInterceptor()
 
                         ' NotifyAndDelete also removes the matching SMS from the inbox, while
@@ -1538,6 +1541,7 @@ Public Class MainForm
                 Else
                     Try
                         If Not IsNothing(mInterceptor) Then mInterceptor.DisableApplicationLauncher()
+                        If Not IsNothing(mInterceptor) Then mInterceptor.Dispose()
                         ' Clearing the keyword is what marks SMS import as off for the Options
                         ' dialog.
                         msKeyWord = String.Empty
@@ -1623,6 +1627,7 @@ Public Class MainForm
         Dim bDupResult As Boolean
         Dim iID As Int32
 
+        If IsNothing(lvwNotes.FocusedItem) Then Exit Sub
         iID = CType(lvwNotes.FocusedItem.SubItems(6).Text, Int32)
         drCurrent = appData.GetRow(iID)
         bDupResult = IsDuplicate(dsFavorites.DataSet, drCurrent)

@@ -13,8 +13,7 @@ Public Class Options
     End Sub
 
     ''' <summary>
-    ''' This overload leaves ParentForm unset and skips InitializeScrolling, yet Load and Closing
-    ''' both call ParentForm.
+    ''' This overload leaves ParentForm unset and skips InitializeScrolling.
     ''' </summary>
     Public Sub New()
         MyBase.New()
@@ -29,7 +28,7 @@ Public Class Options
     Friend ShowType As Common.ShowType = Common.ShowType.Active
 
     Private Sub Options_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
-        ParentForm.Show()
+        ParentForm?.Show()
 
     End Sub
     Private Sub InitializeScrolling()
@@ -49,7 +48,7 @@ Public Class Options
     End Sub
 
     Private Sub Options_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ParentForm.Hide()
+        ParentForm?.Hide()
         Panel1.Width = Me.Width
         ' The enum is read as one-based here and in mnuDone_Click: value 1 pairs with combo index
         ' 0, so the CboFont and CboSortType item order must follow the enum order.
@@ -85,6 +84,7 @@ Public Class Options
                 If Me.TxtKeyWord.Text.Trim = String.Empty Then
                     MessageBox.Show("Please enter some keyword to uniquely identify the sms messages!", _
                      "Keyword", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                    RegEdit.RegistryCloseKey(hReg)
                     Exit Sub
                 End If
             Else
@@ -98,9 +98,11 @@ Public Class Options
             Dim blret As Boolean
 
             blret = RegEdit.RegistrySetValue(hReg, "FontSize", FontSize)
-            blret = RegEdit.RegistrySetValue(hReg, "SortType", SortType)
-            blret = RegEdit.RegistrySetValue(hReg, "SortField", SortField)
-            blret = RegEdit.RegistrySetValue(hReg, "ShowType", ShowType)
+            blret = RegEdit.RegistrySetValue(hReg, "SortType", SortType) And blret
+            blret = RegEdit.RegistrySetValue(hReg, "SortField", SortField) And blret
+            blret = RegEdit.RegistrySetValue(hReg, "ShowType", ShowType) And blret
+            RegEdit.RegistryCloseKey(hReg)
+            If Not blret Then Throw New IOException()
             Me.DialogResult = DialogResult.OK
         Catch ex As Exception
 

@@ -84,11 +84,11 @@ Public Module RegEdit
         Dim bReturn As Boolean = False
 
         Try
-            ' The size passed is the UTF-16 byte count, two per character: "abc" gives 6.
+            ' The size passed is the UTF-16 byte count with the terminating null: "abc" gives 8.
             Dim btValue() As Byte = System.Text.Encoding.Unicode.GetBytes(sValue)
             Dim iError As Integer = RegSetValueEx(iKey, sValueName, _
                                                   0, REG_SZ, _
-                                                  sValue, btValue.Length)
+                                                  sValue, btValue.Length + 2)
             If iError = 0 Then
                 bReturn = True
             End If

@@ -4,7 +4,7 @@ Partial Public Class ViewForm
     Private ParentForm As Form
 
     ''' <summary>
-    ''' Only this constructor sets ParentForm, which Load and Closing both use.
+    ''' Only this constructor sets ParentForm, which Load hides and Closing shows again.
     ''' </summary>
     Public Sub New(ByVal ParentForm As Form)
         MyBase.New()
@@ -35,7 +35,7 @@ Partial Public Class ViewForm
 
     Private Sub ViewForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
 
-        ParentForm.Show()
+        ParentForm?.Show()
 
     End Sub
 
@@ -43,7 +43,7 @@ Partial Public Class ViewForm
     ''' TxtNotes must be filled before Load runs; blank or whitespace-only notes hide the box.
     ''' </summary>
     Private Sub ViewForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.ParentForm.Hide()
+        Me.ParentForm?.Hide()
         If Me.TxtNotes.Text.Trim = String.Empty Then
             Me.TxtNotes.Visible = False
             Me.TxtNotes.Enabled = False

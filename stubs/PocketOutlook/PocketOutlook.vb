@@ -49,15 +49,15 @@ Namespace MessageInterception
     ''' <summary>
     ''' A rule stored by EnableApplicationLauncher outlives the program: it is a file named after
     ''' the rule in the inbox's "rules" folder. While MessageReceived has a handler, a timer on the
-    ''' UI thread looks at the inbox and raises it once for each message that meets the condition.
-    ''' One interceptor watches for a rule name: the one that stored or read the rule last.
+    ''' UI thread looks at the inbox and raises it once for each message that meets the condition,
+    ''' until the interceptor is disposed.
     ''' </summary>
     Public Class MessageInterceptor
+        Implements IDisposable
         Public InterceptionAction As InterceptionAction
         Public MessageCondition As New MessageCondition
         Public Event MessageReceived As MessageInterceptorEventHandler
         Private msRuleName As String
-        Private Shared Watching As New Dictionary(Of String, MessageInterceptor)
         Private WithEvents mTimer As New Windows.Forms.Timer With {.Interval = 500, .Enabled = True}
 
         Public Sub New()
@@ -68,7 +68,7 @@ Namespace MessageInterception
             InterceptionAction = [Enum].Parse(GetType(InterceptionAction), sLines(0))
             MessageCondition.CaseSensitive = CBool(sLines(1))
             MessageCondition.ComparisonValue = sLines(2)
-            Watch(ruleName)
+            msRuleName = ruleName
         End Sub
 
         Public Shared Function Inbox() As String
@@ -88,19 +88,16 @@ Namespace MessageInterception
         Public Sub EnableApplicationLauncher(ByVal ruleName As String)
             Directory.CreateDirectory(Path.GetDirectoryName(RuleFile(ruleName)))
             File.WriteAllLines(RuleFile(ruleName), New String() {InterceptionAction.ToString, MessageCondition.CaseSensitive.ToString, MessageCondition.ComparisonValue})
-            Watch(ruleName)
-        End Sub
-
-        Private Sub Watch(ByVal ruleName As String)
-            If Watching.ContainsKey(ruleName) Then Watching(ruleName).mTimer.Enabled = False
-            Watching(ruleName) = Me
             msRuleName = ruleName
         End Sub
 
-        ''' <summary>Removes the stored rule; this interceptor stops looking at the inbox.</summary>
+        ''' <summary>Removes the stored rule; this interceptor goes on looking at the inbox.</summary>
         Public Sub DisableApplicationLauncher()
-            mTimer.Enabled = False
             If msRuleName <> "" Then File.Delete(RuleFile(msRuleName))
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            mTimer.Dispose()
         End Sub
 
         Private Sub mTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimer.Tick

@@ -43,6 +43,7 @@ Public Class FileTests
                 App.mnuSaveAs.PerformClick()
             End Sub,
             Sub() Choose(msName),
+            Sub() Reply("Error in saving file!", "OK"),
             Sub()
                 Assert.Equal("ShoppingList - " & msName & "Copy", App.Text)
                 App.mnuOpen.PerformClick()

@@ -68,6 +68,11 @@ Public Class ItemTests
                 Top(Of EditForm)().mnuSave.PerformClick()
             End Sub,
             Sub() Assert.Equal({"Milk 3 l"}, Rows()),
+            Sub()
+                Dim v As New ViewForm()
+                v.Show()
+                v.Close()
+            End Sub,
             Sub() App.Close())
     End Sub
 
@@ -155,6 +160,7 @@ Public Class ItemTests
                 Press(Keys.Right)
                 Assert.Equal("Bread", App.lvwNotes.FocusedItem.Text)
                 Press(Keys.Down)
+                App.MnuAddSelectedToFavorites.PerformClick()
                 Press(Keys.Enter)
             End Sub,
             Sub()

@@ -144,6 +144,8 @@ Friend Module Phone
         timer.Start()
         Application.Run(App)
         timer.Dispose()
+        ' The program's end also ends its SMS interceptor, as it does on the phone.
+        CType(GetType(MainForm).GetField("mInterceptor", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(App), IDisposable)?.Dispose()
         ' Dialogs go before the forms that own them; left to the finalizer, they touch a disposed owner.
         For Each f As Form In Enumerable.Reverse(seen)
             Try

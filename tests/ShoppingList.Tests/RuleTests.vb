@@ -10,8 +10,9 @@ Public Class RuleTests
         Assert.Null(data.GetRow(99))
         Dim saved As New ApplicationData(Folder & "\Test.spl")
         Assert.Equal({2, 0}, {saved.GetCount, saved.GetActiveCount})
+        Assert.Equal(3, saved.Add(saved.GetRow(1), False))
         Assert.True(saved.ActivateAll(True, True))
-        Assert.Equal(2, New ApplicationData(Folder & "\Test.spl").GetActiveCount)
+        Assert.Equal(3, New ApplicationData(Folder & "\Test.spl").GetActiveCount)
     End Sub
 
     <Fact>

@@ -8,6 +8,12 @@ Public Class SmsTests
         Return sFile
     End Function
 
+    ''' <summary>Lets the interceptors look at the inbox twice.</summary>
+    Private Shared Sub Pause()
+        Dim tEnd As Date = Now.AddSeconds(1)
+        WaitFor(Function() Now > tEnd)
+    End Sub
+
     Private Shared Sub SetSms(ByVal bEnable As Boolean, ByVal sKeyWord As String, ByVal bDelete As Boolean)
         Dim f As Options = Top(Of Options)()
         f.ChkEnable.Checked = bEnable
@@ -45,19 +51,29 @@ Public Class SmsTests
             Sub()
                 Assert.True(Top(Of Options)().ChkEnable.Checked)
                 Assert.Equal("shop4", Top(Of Options)().TxtKeyWord.Text)
-                SetSms(True, "shop4", True)
+                SetSms(True, "list", True)
             End Sub,
             Sub()
-                sBen = Sms("Ben", "SHOP4 eggs 6!!")
+                sOther = Sms("Carl", "shop4 tea!!")
+                sBen = Sms("Ben", "LIST eggs 6!!")
                 WaitFor(Function() Rows().Length = 3)
+                Pause()
             End Sub,
             Sub()
-                Assert.Equal("eggs 6 ", Rows()(0))
+                Assert.Equal({"eggs 6 ", "milk 2 l", "fresh bread 1 "}, Rows())
                 Assert.False(File.Exists(sBen) Or File.Exists(sBen & ".read"))
+                Assert.True(File.Exists(sOther))
                 App.mnuOptions.PerformClick()
             End Sub,
             Sub() SetSms(False, "", False),
-            Sub() App.mnuMenuExit.PerformClick())
+            Sub()
+                sOther = Sms("Ben", "list jam!!")
+                Pause()
+            End Sub,
+            Sub()
+                Assert.True(File.Exists(sOther))
+                App.mnuMenuExit.PerformClick()
+            End Sub)
         Assert.False(Microsoft.WindowsMobile.PocketOutlook.MessageInterception.MessageInterceptor.IsApplicationLauncherEnabled("WeltaDor.ShoppingList"))
     End Sub
 

@@ -16,7 +16,7 @@ Public Class StartTests
     End Sub
 
     <Fact>
-    Public Sub StartKeepsTheDefaultListWhenTheLastListsFolderIsGone()
+    Public Sub StartKeepsTheDefaultListWhenTheLastListIsGoneAndTellsWhenItIsUnreadable()
         Fresh()
         SetSetting("DataFilePath", Folder & "/gone\Old.spl")
         Run(Sub()
@@ -24,6 +24,10 @@ Public Class StartTests
                 Answer("OK")
             End Sub,
             Sub() Assert.Equal("ShoppingList - New List", App.Text),
+            Sub() App.Close())
+        File.WriteAllText(Folder & "/Bad.spl", "<ShoppingListData><ShoppingList>")
+        SetSetting("DataFilePath", Folder & "\Bad.spl")
+        Run(Sub() Reply("Can't read '" & Folder & "\Bad.spl'!", "OK"),
             Sub() App.Close())
     End Sub
 
