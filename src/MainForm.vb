@@ -110,8 +110,8 @@ Public Class MainForm
                 Try
                     ' Only the rows currently shown are deleted. Each one is removed without
                     ' saving, the file is written once after the loop, and a failure on one row is
-                    ' reported without stopping the rest. The list is then rebuilt from the data, so
-                    ' a row that failed stays in it.
+                    ' reported without stopping the rest. The list, its counts and its selection are
+                    ' then rebuilt from the data, so a row that failed stays in it.
                     For Each myItem As ListViewItem In lvwNotes.Items
 
                         If Not appData.Delete(CInt(myItem.SubItems(6).Text), False) Then
@@ -121,8 +121,6 @@ Public Class MainForm
 
                     appData.SaveFile()
                     PopulateListView(False)
-                    DisplayLabel(-1)
-                    SelectListItem()
                 Catch ex As Exception
                     MessageBox.Show(ex.Message)
                 End Try
@@ -1540,8 +1538,10 @@ Public Class MainForm
                     End Try
                 Else
                     Try
-                        If Not IsNothing(mInterceptor) Then mInterceptor.DisableApplicationLauncher()
-                        If Not IsNothing(mInterceptor) Then mInterceptor.Dispose()
+                        If Not IsNothing(mInterceptor) Then
+                            mInterceptor.DisableApplicationLauncher()
+                            mInterceptor.Dispose()
+                        End If
                         ' Clearing the keyword is what marks SMS import as off for the Options
                         ' dialog.
                         msKeyWord = String.Empty
