@@ -1022,8 +1022,7 @@ Public Class MainForm
     End Sub
 
     Private Sub SetFormCaption()
-        ' The caption is AppName, " - ", and the file name.
-        Me.Text = AppName & Chr(32) & Chr(45) & Chr(32) & ExtractFileName(msCurrentDataFile)
+        Me.Text = AppName & " - " & ExtractFileName(msCurrentDataFile)
     End Sub
 
     Private Sub SetSorting(ByVal iSortType As SortType)
