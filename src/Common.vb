@@ -220,14 +220,13 @@ Module Common
     Public Declare Sub LocalFree Lib "coredll.dll" (ByVal ptr As IntPtr)
 
     Public Sub ExecuteApp(ByVal sAppPath As String)
-        Dim sMsg As String = sAppPath
-        Dim cbMsg As Int32 = (sMsg.Length * 2) + 2 ' length of message + null char 
+        Dim cbMsg As Int32 = (sAppPath.Length * 2) + 2 ' length of message + null char 
 
         Dim hglobal As IntPtr = LocalAlloc(LMEM_ZEROINIT, cbMsg) ' allocate native memory for the string
 
         Try
             ' copy our string into the native memory
-            Runtime.InteropServices.Marshal.Copy(System.Text.UnicodeEncoding.Unicode.GetBytes(sMsg), 0, hglobal, cbMsg - 2)
+            Runtime.InteropServices.Marshal.Copy(System.Text.UnicodeEncoding.Unicode.GetBytes(sAppPath), 0, hglobal, cbMsg - 2)
 
             Dim seInfo As New SHELLEXECUTEINFO()
             seInfo.cbSize = Convert.ToUInt32(60)

@@ -65,7 +65,7 @@ Partial Public Class ListForm
         'Wait cursor during start up
         Cursor.Current = Cursors.WaitCursor
         Dim oRow As DataRow
-        Dim di As DataSet = New DataSet
+        Dim di As DataSet
         Dim drArray() As DataRow
         Dim s As String
         Dim i As Integer

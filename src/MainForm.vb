@@ -57,7 +57,6 @@ Public Class MainForm
 
         Dim myForm As New EditForm(Me)
         Dim iKeyValue As Int32 = 0
-        Dim sDesc As String = String.Empty
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
         myForm.Text = "Add"
@@ -73,8 +72,6 @@ Public Class MainForm
             End If
 
             If myForm.ShowDialog() = DialogResult.Yes Then
-
-                iKeyValue = 0
 
                 ' A quantity that is not numeric throws here, so nothing is added and the message
                 ' is shown below.
@@ -174,7 +171,7 @@ Public Class MainForm
 
         Dim dr As DataRow
         Dim drArray() As DataRow
-        Dim ds As New DataSet
+        Dim ds As DataSet
         Dim sFilter As String
         Dim sSort As String
 
@@ -343,14 +340,13 @@ Public Class MainForm
             ImageList1.Images.Clear()
             Dim iCounter As Int32
             For iCounter = 1 To IMAGE_COUNT
-                Dim AppPath As String, sImageFile As String
+                Dim sImageFile As String
                 ' Choose is 1-based, and the order fixes the image indexes. Indexes 0 to 2 are
                 ' priority low/normal/high, which is why a priority value is used directly as
                 ' ImageIndex. Index 3 is completed and 4 is mail, matching miCompletedIcon and
                 ' miEmailIcon. Reordering this list changes every icon shown.
                 sImageFile = Choose(iCounter, "priority_low.png", "priority_normal.png", "priority_high.png", "completed.png", "mail.png")
 
-                AppPath = Common.AppPath
                 Dim myImage As System.Drawing.Image = New System.Drawing.Bitmap(Path.Combine(AppPath, sImageFile))
                 ImageList1.Images.Add(myImage)
             Next
@@ -783,7 +779,7 @@ Public Class MainForm
 
     Private Sub ExportToFile(ByVal sFilePath As String)
 
-        Dim dstExport As New DataSet
+        Dim dstExport As DataSet
 
         ' Export never overwrites an existing file.
         If System.IO.File.Exists(sFilePath) Then
@@ -1349,7 +1345,6 @@ Public Class MainForm
 
     Private Sub ProcessMessage(ByVal sMessageStr As String, ByVal sNotes As String)
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        Dim sDesc As String = String.Empty
         Dim sLines() As String, sTemp As String = String.Empty
         Try
             ' The message body is read from just past the keyword up to the first "!!", and then
@@ -1562,7 +1557,7 @@ Public Class MainForm
         Dim dsFavorites As New ApplicationData(gsMasterDataFile)
         Dim bDupResult As Boolean
         Dim drCurrent As DataRow
-        Dim msgResult As New DialogResult
+        Dim msgResult As DialogResult
 
         For Each drCurrent In appData.DataSet.Tables(TableName).Rows
 
@@ -1706,7 +1701,6 @@ Public Class MainForm
     End Sub
 
     Private Sub mnuAddFromFavorites_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAddFromFavorites.Click
-        Dim dsFavorites As DataSet
         Dim msgResult As DialogResult
 
         If Not File.Exists(gsMasterDataFile) Then
@@ -1719,7 +1713,6 @@ Public Class MainForm
 
         If msgResult = Windows.Forms.DialogResult.OK Then
             Dim iKeyValue As Int32 = 0
-            Dim sDesc As String = String.Empty
 
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
@@ -1731,8 +1724,6 @@ Public Class MainForm
                     ' doubles as the icon index.
                     For Each lvwItem As ListViewItem In myForm.lvwList.Items
                         If lvwItem.Checked Then
-
-                            iKeyValue = 0
 
                             iKeyValue = appData.Add(lvwItem.Text, CType(lvwItem.SubItems(1).Text, Decimal), lvwItem.SubItems(2).Text, True, CType(lvwItem.SubItems(4).Text, Int16), lvwItem.SubItems(3).Text, False)
 
