@@ -229,9 +229,9 @@ Module Common
             Runtime.InteropServices.Marshal.Copy(System.Text.UnicodeEncoding.Unicode.GetBytes(sAppPath), 0, hglobal, cbMsg - 2)
 
             Dim seInfo As New SHELLEXECUTEINFO()
-            seInfo.cbSize = Convert.ToUInt32(60)
-            seInfo.dwHotKey = Convert.ToUInt32(0)
-            seInfo.fMask = Convert.ToUInt32(0)
+            seInfo.cbSize = 60
+            seInfo.dwHotKey = 0
+            seInfo.fMask = 0
             seInfo.hIcon = IntPtr.Zero
             seInfo.hInstApp = IntPtr.Zero
             seInfo.hProcess = IntPtr.Zero

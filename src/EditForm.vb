@@ -59,8 +59,8 @@ Public Class EditForm
     Private Sub EditForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Load hides ParentForm, when the constructor was given one, and Closing shows it again.
         ParentForm?.Hide()
-        ' Index 1 is "Normal" in the designer's Low/Normal/High list.
-        If CboPriority.SelectedIndex = -1 Then CboPriority.SelectedIndex = 1
+        ' The designer's Low/Normal/High list follows the Priority values.
+        If CboPriority.SelectedIndex = -1 Then CboPriority.SelectedIndex = Priority.Normal
         ' The form's caption, "Add" or "Edit", serves as the mode flag.
         If Me.Text = "Add" Then ChkActive.Checked = True
 

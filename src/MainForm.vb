@@ -376,7 +376,7 @@ Public Class MainForm
             sShowType = RegEdit.RegistryGetValue(iSubKey, "ShowType")
             sWidth = RegEdit.RegistryGetValue(iSubKey, "ColWidth")
             '### File should be opened before other settings as it resets some settings
-            arrWidth = sWidth.Split(CType(":", Char()))
+            arrWidth = sWidth.Split(":"c)
 
         Catch ex As Exception
         Finally
@@ -399,7 +399,7 @@ Public Class MainForm
 
             ' Saved font size must be 1 to 3, sort type 1 to 2 and show type 0 to 2. Out-of-range
             ' or missing registry values keep the field defaults.
-            If (Val(sFontSize) > 3) Or (Val(sFontSize) < 1) Then
+            If (Val(sFontSize) > FontSize.Large) Or (Val(sFontSize) < FontSize.Small) Then
                 SetFont(miFontSize)
             Else
                 SetFont(CType(sFontSize, Int32)) ' value saved in reg
@@ -413,12 +413,12 @@ Public Class MainForm
                 msSortField = sSortField
             End If
 
-            If Val(sSortType) > 2 Or Val(sSortType) < 1 Then
+            If Val(sSortType) > SortType.Desc Or Val(sSortType) < SortType.Asc Then
                 SetSorting(miSortType)
             Else
                 SetSorting(CInt(Val(sSortType)))
             End If
-            If Val(sShowType) > 2 Or Val(sShowType) < 0 Then
+            If Val(sShowType) > ShowType.Completed Or Val(sShowType) < ShowType.All Then
                 SetShowType(miShowType)
             Else
                 SetShowType(CInt(Val(sShowType)))
@@ -671,7 +671,7 @@ Public Class MainForm
                         ' active, priority, notes. Splitting is on every comma, and only one
                         ' leading and one trailing quote are stripped. This matches ExportToFile,
                         ' which replaces commas inside text with spaces.
-                        sFields = sText.Split(CType(",", Char()))
+                        sFields = sText.Split(","c)
 
                         Dim myRow As New ShoppingRecord(1, True)
                         Try
@@ -702,19 +702,19 @@ Public Class MainForm
                                     ' low/normal/high, become 1 (normal).
                                     Case 4
                                         If IsNumeric(sField) Then
-                                            If Convert.ToInt32(sField) > 2 Or Convert.ToInt32(sField) < 0 Then
-                                                myRow.Priority = 1
+                                            If Convert.ToInt32(sField) > Priority.High Or Convert.ToInt32(sField) < Priority.Low Then
+                                                myRow.Priority = Priority.Normal
                                             Else
                                                 myRow.Priority = CType(sField, Int16)
                                             End If
                                         ElseIf sField.ToLower.IndexOf("low") >= 0 Then
-                                            myRow.Priority = CType(0, Int16)
+                                            myRow.Priority = Priority.Low
                                         ElseIf sField.ToLower.IndexOf("normal") >= 0 Then
-                                            myRow.Priority = CType(1, Int16)
+                                            myRow.Priority = Priority.Normal
                                         ElseIf sField.ToLower.IndexOf("high") >= 0 Then
-                                            myRow.Priority = CType(2, Int16)
+                                            myRow.Priority = Priority.High
                                         Else
-                                            myRow.Priority = CType(1, Int16)
+                                            myRow.Priority = Priority.Normal
                                         End If
                                     Case 5 : myRow.Notes = sField
                                 End Select
@@ -1368,9 +1368,9 @@ Public Class MainForm
                     Dim sLine, sParts() As String
                     sLine = sLines(iIndex).Replace(vbLf, "").Trim
                     If sLine <> String.Empty Then
-                        sParts = sLine.Split(CType(" ", Char()))
+                        sParts = sLine.Split(" "c)
                         Dim sDescTemp As String = String.Empty, dQty As Decimal = Decimal.One, sUnit As String = String.Empty
-                        Dim bActive As Boolean = True, iKeyValue As Int32, iPriority As Int16 = 1
+                        Dim bActive As Boolean = True, iKeyValue As Int32, iPriority As Int16 = Priority.Normal
 
                         Dim iCount As Int32 = 0
                         ' Words are read in order. The first is the description. A second word
@@ -1388,20 +1388,20 @@ Public Class MainForm
                                         If IsNumeric(sParts(i)) Then
                                             dQty = CType(sParts(i), Decimal)
                                         ElseIf sParts(i).Trim = "!" Then
-                                            iPriority = 2
+                                            iPriority = Priority.High
                                         Else
                                             sDescTemp &= " " & sParts(i)
                                             iCount -= 1
                                         End If
                                     Case 2
                                         If sParts(i).Trim = "!" Then
-                                            iPriority = 2
+                                            iPriority = Priority.High
                                         Else
                                             sUnit = sParts(i)
                                         End If
                                     Case 3
                                         If sParts(i).Trim = "!" Then
-                                            iPriority = 2
+                                            iPriority = Priority.High
                                         End If
                                 End Select
 
