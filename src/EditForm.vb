@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class EditForm
 
-    Private oEditModeHndler As New EditModeHandler
+    Private oEditModeHandler As New EditModeHandler
     Private ParentForm As Windows.Forms.Form
     Private bNonNumberEntered As Boolean = False
     Private DescUnitList As New ArrayList
@@ -208,7 +208,7 @@ Public Class EditForm
     Private Sub TxtQty_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles TxtQty.GotFocus
         ' Number mode is switched on only in portrait orientation.
         If miScrHeight > miScrWidth Then
-            oEditModeHndler.SetNumberMode()
+            oEditModeHandler.SetNumberMode()
         End If
 
         TxtQty.SelectAll()

@@ -161,7 +161,7 @@ Public Class MainForm
     End Sub
 
     Private Sub mnuMenuEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMenuEdit.Click
-        EditExpense()
+        EditItem()
     End Sub
 #End Region
 
@@ -456,7 +456,7 @@ Public Class MainForm
             If IsNothing(lvwNotes.FocusedItem) Then
                 AddItem("Add")
             Else
-                ViewExpense()
+                ViewItem()
             End If
             e.Handled = True
         ElseIf e.KeyCode = Keys.D6 Then
@@ -604,7 +604,7 @@ Public Class MainForm
                 .SubItems(2).Text = myForm.TxtUnit.Text
                 .SubItems(3).Text = myForm.TxtNotes.Text
                 ' The Boolean is stored as "True"/"False" text, which CBool reads back in
-                ' AssignValues, ViewExpense and ModifyActiveField.
+                ' AssignValues, ViewItem and ModifyActiveField.
                 .SubItems(4).Text = myForm.ChkActive.Checked
                 .SubItems(5).Text = myForm.CboPriority.SelectedIndex.ToString
                 .SubItems(6).Text = iKeyValue.ToString
@@ -929,21 +929,21 @@ Public Class MainForm
     ''' data.
     ''' </summary>
     Private Sub DisplayLabel(ByVal iCount As Int32)
-        Dim iCount2 As Int32 = 0
+        Dim iActiveCount As Int32 = 0
         Try
             If iCount < 0 Then
                 iCount = appData.GetCount
 
-                iCount2 = appData.GetActiveCount
+                iActiveCount = appData.GetActiveCount
             ElseIf iCount > 0 Then
-                iCount2 = appData.GetActiveCount
+                iActiveCount = appData.GetActiveCount
             End If
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         End Try
 
         LblTotal.Text = "Total: " & iCount
-        LblActive.Text = "Active:" & iCount2
+        LblActive.Text = "Active:" & iActiveCount
     End Sub
 
     Private Sub SetFont(ByVal size As FontSize)
@@ -1045,7 +1045,7 @@ Public Class MainForm
     End Sub
 
 
-    Private Sub EditExpense()
+    Private Sub EditItem()
         If IsNothing(lvwNotes.FocusedItem) Then
             Exit Sub
         End If
@@ -1081,7 +1081,7 @@ Public Class MainForm
         myForm.Close()
     End Sub
 
-    Private Sub ViewExpense()
+    Private Sub ViewItem()
         Dim myForm As New ViewForm(Me)
 
         Try
@@ -1103,7 +1103,7 @@ Public Class MainForm
                 ' made in the view is applied through the same path as the Complete key.
                 If result = Windows.Forms.DialogResult.Yes Then
                     myForm.Close()
-                    EditExpense()
+                    EditItem()
                 Else
                     If CBool(lvwNotes.FocusedItem.SubItems(4).Text) <> myForm.ChkActive.Checked Then
                         ModifyActiveField()
@@ -1554,14 +1554,14 @@ Public Class MainForm
 
     Private Sub MnuAddAllToFavorites_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuAddAllToFavorites.Click
 
-        Dim dsFavorites As New ApplicationData(gsMasterDataFile)
+        Dim appFavorites As New ApplicationData(gsMasterDataFile)
         Dim bDupResult As Boolean
         Dim drCurrent As DataRow
         Dim msgResult As DialogResult
 
         For Each drCurrent In appData.DataSet.Tables(TableName).Rows
 
-            bDupResult = IsDuplicate(dsFavorites.DataSet, drCurrent)
+            bDupResult = IsDuplicate(appFavorites.DataSet, drCurrent)
 
             ' The duplicate question is asked only once. The answer then applies to every later
             ' duplicate in this run.
@@ -1572,7 +1572,7 @@ Public Class MainForm
             If Not bDupResult Or (msgResult = Windows.Forms.DialogResult.Yes) Then
                 ' Rows are added without saving, and Favorites is saved once at the end. A failed
                 ' add returns before that save.
-                If dsFavorites.Add(drCurrent, False) < 0 Then
+                If appFavorites.Add(drCurrent, False) < 0 Then
                     MessageBox.Show("Error adding records to Favorites!", "Save", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
 
                     Exit Sub
@@ -1580,7 +1580,7 @@ Public Class MainForm
             End If
         Next
 
-        dsFavorites.SaveFile()
+        appFavorites.SaveFile()
         MessageBox.Show("All items added to Favorites!", AppName, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
     End Sub
 
@@ -1617,14 +1617,14 @@ Public Class MainForm
 
     Private Sub MnuAddSelectedToFavorites_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnuAddSelectedToFavorites.Click
         Dim drCurrent As DataRow
-        Dim dsFavorites As New ApplicationData(gsMasterDataFile)
+        Dim appFavorites As New ApplicationData(gsMasterDataFile)
         Dim bDupResult As Boolean
         Dim iID As Int32
 
         If IsNothing(lvwNotes.FocusedItem) Then Exit Sub
         iID = CType(lvwNotes.FocusedItem.SubItems(6).Text, Int32)
         drCurrent = appData.GetRow(iID)
-        bDupResult = IsDuplicate(dsFavorites.DataSet, drCurrent)
+        bDupResult = IsDuplicate(appFavorites.DataSet, drCurrent)
 
         If bDupResult Then
             If MessageBox.Show("'" & drCurrent("description") & "' already exist in Favorites! Do you want to add again?", AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then
@@ -1632,7 +1632,7 @@ Public Class MainForm
             End If
         End If
 
-        If dsFavorites.Add(drCurrent, True) < 0 Then
+        If appFavorites.Add(drCurrent, True) < 0 Then
             MessageBox.Show("Error adding record to Favorites!", AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         Else
             MessageBox.Show("Selected item was added to Favorites!", AppName, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
