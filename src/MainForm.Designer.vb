@@ -1,7 +1,7 @@
 Partial Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents lvwNotes As System.Windows.Forms.ListView
+    Friend WithEvents lvwItems As System.Windows.Forms.ListView
     Friend WithEvents mnuMenuEdit As System.Windows.Forms.MenuItem
     Friend WithEvents MenuItem1 As System.Windows.Forms.MenuItem
     Friend WithEvents mnuMenuExit As System.Windows.Forms.MenuItem
@@ -85,7 +85,7 @@ Partial Class MainForm
         Me.mnuAbout = New System.Windows.Forms.MenuItem()
         Me.MenuItem4 = New System.Windows.Forms.MenuItem()
         Me.mnuMenuExit = New System.Windows.Forms.MenuItem()
-        Me.lvwNotes = New System.Windows.Forms.ListView()
+        Me.lvwItems = New System.Windows.Forms.ListView()
         Me.colDesc = New System.Windows.Forms.ColumnHeader()
         Me.colQty = New System.Windows.Forms.ColumnHeader()
         Me.colUnit = New System.Windows.Forms.ColumnHeader()
@@ -248,23 +248,23 @@ Partial Class MainForm
         '
         Me.mnuMenuExit.Text = "Exit"
         '
-        'lvwNotes
+        'lvwItems
         '
-        Me.lvwNotes.Columns.Add(Me.colDesc)
-        Me.lvwNotes.Columns.Add(Me.colQty)
-        Me.lvwNotes.Columns.Add(Me.colUnit)
-        Me.lvwNotes.Columns.Add(Me.colNotes)
-        Me.lvwNotes.Columns.Add(Me.colActive)
-        Me.lvwNotes.Columns.Add(Me.colPriority)
-        Me.lvwNotes.Columns.Add(Me.colId)
-        Me.lvwNotes.Font = New System.Drawing.Font("Segoe Condensed", 11.0!, System.Drawing.FontStyle.Regular)
-        Me.lvwNotes.FullRowSelect = True
-        Me.lvwNotes.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
-        Me.lvwNotes.Location = New System.Drawing.Point(0, 0)
-        Me.lvwNotes.Size = New System.Drawing.Size(239, 238)
-        Me.lvwNotes.SmallImageList = Me.ImageList1
-        Me.lvwNotes.View = System.Windows.Forms.View.Details
-        Me.lvwNotes.Visible = False
+        Me.lvwItems.Columns.Add(Me.colDesc)
+        Me.lvwItems.Columns.Add(Me.colQty)
+        Me.lvwItems.Columns.Add(Me.colUnit)
+        Me.lvwItems.Columns.Add(Me.colNotes)
+        Me.lvwItems.Columns.Add(Me.colActive)
+        Me.lvwItems.Columns.Add(Me.colPriority)
+        Me.lvwItems.Columns.Add(Me.colId)
+        Me.lvwItems.Font = New System.Drawing.Font("Segoe Condensed", 11.0!, System.Drawing.FontStyle.Regular)
+        Me.lvwItems.FullRowSelect = True
+        Me.lvwItems.HeaderStyle = System.Windows.Forms.ColumnHeaderStyle.Nonclickable
+        Me.lvwItems.Location = New System.Drawing.Point(0, 0)
+        Me.lvwItems.Size = New System.Drawing.Size(239, 238)
+        Me.lvwItems.SmallImageList = Me.ImageList1
+        Me.lvwItems.View = System.Windows.Forms.View.Details
+        Me.lvwItems.Visible = False
         '
         'colDesc
         '
@@ -362,7 +362,7 @@ Partial Class MainForm
         '
         Me.BackColor = System.Drawing.SystemColors.Info
         Me.ClientSize = New System.Drawing.Size(240, 266)
-        Me.Controls.Add(Me.lvwNotes)
+        Me.Controls.Add(Me.lvwItems)
         Me.Controls.Add(Me.LblActive)
         Me.Controls.Add(Me.LblTotal)
         Me.Controls.Add(Me.ProgressBar1)

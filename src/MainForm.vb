@@ -65,7 +65,7 @@ Public Class MainForm
             ' For a duplicate, the dialog is pre-filled from the focused row. With nothing focused
             ' it opens empty, the same as a new item.
             If sMessage = "Duplicate" Then
-                If Not IsNothing(lvwNotes.FocusedItem) Then
+                If Not IsNothing(lvwItems.FocusedItem) Then
                     'assign existing values
                     AssignValues(myForm)
                 End If
@@ -89,12 +89,12 @@ Public Class MainForm
         myForm.Close()
         EnableMenus()
         System.Windows.Forms.Cursor.Current = Cursors.Default
-        lvwNotes.Focus()
+        lvwItems.Focus()
 
     End Sub
 
     Private Sub mnuMenuDeleteAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMenuDeleteAll.Click
-        If lvwNotes.Items.Count > 0 Then
+        If lvwItems.Items.Count > 0 Then
             Dim objResult As Microsoft.VisualBasic.MsgBoxResult
 
             objResult = MsgBox("ALL entries shown here will be deleted! Are you sure?", _
@@ -109,7 +109,7 @@ Public Class MainForm
                     ' saving, the file is written once after the loop, and a failure on one row is
                     ' reported without stopping the rest. The list, its counts and its selection are
                     ' then rebuilt from the data, so a row that failed stays in it.
-                    For Each myItem As ListViewItem In lvwNotes.Items
+                    For Each myItem As ListViewItem In lvwItems.Items
 
                         If Not appData.Delete(CInt(myItem.SubItems(6).Text), False) Then
                             MessageBox.Show("Error in deleting item '" & myItem.Text & "'! ", AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
@@ -130,8 +130,8 @@ Public Class MainForm
     End Sub
 
     Private Sub mnuMenuDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteSelected.Click
-        If lvwNotes.Items.Count > 0 Then
-            If Not IsNothing(lvwNotes.FocusedItem) Then
+        If lvwItems.Items.Count > 0 Then
+            If Not IsNothing(lvwItems.FocusedItem) Then
                 Dim objResult As Microsoft.VisualBasic.MsgBoxResult
 
                 objResult = MsgBox("The selected entry will be deleted! Are you sure?", _
@@ -141,8 +141,8 @@ Public Class MainForm
                 If objResult = Microsoft.VisualBasic.MsgBoxResult.Yes Then
                     System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                     Try
-                        If appData.Delete(CInt(lvwNotes.FocusedItem.SubItems(6).Text), True) Then
-                            lvwNotes.Items.Remove(lvwNotes.FocusedItem)
+                        If appData.Delete(CInt(lvwItems.FocusedItem.SubItems(6).Text), True) Then
+                            lvwItems.Items.Remove(lvwItems.FocusedItem)
                             DisplayLabel(-1)
                         End If
                     Catch ex As Exception
@@ -187,7 +187,7 @@ Public Class MainForm
             Exit Sub
         End If
 
-        lvwNotes.Items.Clear()
+        lvwItems.Items.Clear()
 
         Dim lvwitemTemp As ListViewItem
         ' "id >= 0" matches every row. It is there so the show-type condition can always be
@@ -225,7 +225,7 @@ Public Class MainForm
                 End If
             End If
 
-            lvwNotes.Items.Add(lvwitemTemp)
+            lvwItems.Items.Add(lvwitemTemp)
 
             iCounter += 1
             ' Integer division gives the percentage done. For example, row 3 of 8 gives 37.
@@ -261,7 +261,7 @@ Public Class MainForm
 
             ' Widths are stored as three zero-padded numbers joined by ":", for example
             ' "104:055:069". MainForm_Load splits on ":" and reads the first three parts.
-            result = RegEdit.RegistrySetValue(iSubKey, "ColWidth", String.Format("{0:000}:{1:000}:{2:000}", lvwNotes.Columns(0).Width, lvwNotes.Columns(1).Width, lvwNotes.Columns(2).Width))
+            result = RegEdit.RegistrySetValue(iSubKey, "ColWidth", String.Format("{0:000}:{1:000}:{2:000}", lvwItems.Columns(0).Width, lvwItems.Columns(1).Width, lvwItems.Columns(2).Width))
 
         Catch ex As Exception
         End Try
@@ -312,9 +312,9 @@ Public Class MainForm
         ' While this flag is True, SetSorting and SetShowType only store their value. The list is
         ' filled once, by PopulateListView(True), after all settings are read.
         mbInitializing = True
-        lvwNotes.Width = dWorkingWidth
-        lvwNotes.Height = dWorkingHeight - LblTotal.Height
-        LblTotal.Top = lvwNotes.Height
+        lvwItems.Width = dWorkingWidth
+        lvwItems.Height = dWorkingHeight - LblTotal.Height
+        LblTotal.Top = lvwItems.Height
         LblActive.Top = LblTotal.Top
         ProgressBar1.Width = dWorkingWidth
         ProgressBar1.Top = dWorkingHeight - ProgressBar1.Height
@@ -324,13 +324,13 @@ Public Class MainForm
         ' 240-pixel width, colDiff is 230, each label is 115 wide, and the columns become
         ' 104/55/69 (103.5 rounds to the even 104). These may be overridden below by the widths
         ' saved in the registry.
-        colDiff = lvwNotes.Width - 10
+        colDiff = lvwItems.Width - 10
         LblActive.Width = colDiff / 2
         LblTotal.Width = colDiff / 2
         LblTotal.Left = colDiff - LblTotal.Width
-        lvwNotes.Columns(0).Width = colDiff * 45 / 100
-        lvwNotes.Columns(1).Width = colDiff * 24 / 100
-        lvwNotes.Columns(2).Width = colDiff * 30 / 100
+        lvwItems.Columns(0).Width = colDiff * 45 / 100
+        lvwItems.Columns(1).Width = colDiff * 24 / 100
+        lvwItems.Columns(2).Width = colDiff * 30 / 100
 
         ProgressBar1.Value = 20
         Application.DoEvents()
@@ -382,7 +382,7 @@ Public Class MainForm
         Finally
             If Not IsNothing(arrWidth) AndAlso arrWidth.Length >= 3 Then
                 For i = 0 To 2
-                    lvwNotes.Columns(i).Width = CType(arrWidth(i), Int32)
+                    lvwItems.Columns(i).Width = CType(arrWidth(i), Int32)
                 Next
             End If
 
@@ -430,7 +430,7 @@ Public Class MainForm
 
         SetFormCaption()
 
-        lvwNotes.Visible = True
+        lvwItems.Visible = True
         mbInitializing = False
         ProgressBar1.Value = 30
         ' A rule registered under mRuleName outlives the process. It is reattached here, and its
@@ -449,11 +449,11 @@ Public Class MainForm
         System.Windows.Forms.Cursor.Current = Cursors.Default
     End Sub
 
-    Private Sub lvwNotes_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvwNotes.KeyDown
-        Dim iCount As Int32 = lvwNotes.Items.Count - 1
+    Private Sub lvwItems_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvwItems.KeyDown
+        Dim iCount As Int32 = lvwItems.Items.Count - 1
 
         If (e.KeyCode = Keys.Enter) Then
-            If IsNothing(lvwNotes.FocusedItem) Then
+            If IsNothing(lvwItems.FocusedItem) Then
                 AddItem("Add")
             Else
                 ViewItem()
@@ -474,30 +474,30 @@ Public Class MainForm
         ' Enter adds a new item instead of viewing one. Left and Right jump to the first and last
         ' row.
         If (e.KeyCode = Keys.Up) Then
-            If lvwNotes.Items(0).Focused Then
-                lvwNotes.Items(iCount).Focused = True
+            If lvwItems.Items(0).Focused Then
+                lvwItems.Items(iCount).Focused = True
                 e.Handled = True
             End If
         ElseIf (e.KeyCode = Keys.Down) Then
-            If lvwNotes.Items(iCount).Focused Then
-                lvwNotes.Items(iCount).Focused = False
+            If lvwItems.Items(iCount).Focused Then
+                lvwItems.Items(iCount).Focused = False
             End If
         ElseIf (e.KeyCode = Keys.Left) Then
-            lvwNotes.Items(0).Focused = True
+            lvwItems.Items(0).Focused = True
         ElseIf (e.KeyCode = Keys.Right) Then
-            lvwNotes.Items(iCount).Focused = True
+            lvwItems.Items(iCount).Focused = True
         End If
 
     End Sub
 
     Private Sub AssignValues(ByVal myForm As EditForm)
         Try
-            myForm.TxtDesc.Text = lvwNotes.FocusedItem.Text
-            myForm.TxtQty.Text = lvwNotes.FocusedItem.SubItems(1).Text
-            myForm.TxtUnit.Text = lvwNotes.FocusedItem.SubItems(2).Text
-            myForm.TxtNotes.Text = lvwNotes.FocusedItem.SubItems(3).Text
-            myForm.ChkActive.Checked = CBool(lvwNotes.FocusedItem.SubItems(4).Text)
-            myForm.CboPriority.SelectedIndex = CType(lvwNotes.FocusedItem.SubItems(5).Text, Int32)
+            myForm.TxtDesc.Text = lvwItems.FocusedItem.Text
+            myForm.TxtQty.Text = lvwItems.FocusedItem.SubItems(1).Text
+            myForm.TxtUnit.Text = lvwItems.FocusedItem.SubItems(2).Text
+            myForm.TxtNotes.Text = lvwItems.FocusedItem.SubItems(3).Text
+            myForm.ChkActive.Checked = CBool(lvwItems.FocusedItem.SubItems(4).Text)
+            myForm.CboPriority.SelectedIndex = CType(lvwItems.FocusedItem.SubItems(5).Text, Int32)
         Catch ex As Exception
         End Try
 
@@ -524,9 +524,9 @@ Public Class MainForm
             ' then focuses that same end. The item is not placed by sort field until the list is
             ' repopulated.
             If miSortType = SortType.Desc Then
-                lvwNotes.Items.Insert(0, lvwItemTemp)
+                lvwItems.Items.Insert(0, lvwItemTemp)
             Else
-                lvwNotes.Items.Add(lvwItemTemp)
+                lvwItems.Items.Add(lvwItemTemp)
             End If
 
             SelectListItem()
@@ -558,9 +558,9 @@ Public Class MainForm
             End If
 
             If miSortType = SortType.Desc Then
-                lvwNotes.Items.Insert(0, lvwItemTemp)
+                lvwItems.Items.Insert(0, lvwItemTemp)
             Else
-                lvwNotes.Items.Add(lvwItemTemp)
+                lvwItems.Items.Add(lvwItemTemp)
             End If
 
             SelectListItem()
@@ -575,30 +575,30 @@ Public Class MainForm
     ''' </summary>
     Private Sub SelectListItem()
         Try
-            If lvwNotes.Items.Count > 0 Then
+            If lvwItems.Items.Count > 0 Then
                 If miSortType = SortType.Desc Then
                     miLastSelected = 0
                 Else
-                    miLastSelected = lvwNotes.Items.Count - 1
+                    miLastSelected = lvwItems.Items.Count - 1
                 End If
-                lvwNotes.EnsureVisible(miLastSelected)
-                If Not IsNothing(lvwNotes.FocusedItem) Then
-                    lvwNotes.FocusedItem.Selected = False
+                lvwItems.EnsureVisible(miLastSelected)
+                If Not IsNothing(lvwItems.FocusedItem) Then
+                    lvwItems.FocusedItem.Selected = False
                 End If
-                lvwNotes.Items(miLastSelected).Focused = True
+                lvwItems.Items(miLastSelected).Focused = True
             Else
                 miLastSelected = -1
             End If
 
             ChangeMenuText()
-            lvwNotes.Focus()
+            lvwItems.Focus()
         Catch ex As Exception
         End Try
     End Sub
 
     Private Sub EditListItem(ByVal myForm As EditForm, ByVal iKeyValue As Int32)
         Try
-            With lvwNotes.FocusedItem
+            With lvwItems.FocusedItem
                 .Text = myForm.TxtDesc.Text
                 .SubItems(1).Text = myForm.TxtQty.Text
                 .SubItems(2).Text = myForm.TxtUnit.Text
@@ -616,7 +616,7 @@ Public Class MainForm
                     End If
                 End If
             End With
-            lvwNotes.EnsureVisible(lvwNotes.FocusedItem.Index)
+            lvwItems.EnsureVisible(lvwItems.FocusedItem.Index)
         Catch ex As Exception
         End Try
 
@@ -645,7 +645,7 @@ Public Class MainForm
 
     Private Sub ImportFile(ByVal sFilePath As String)
         Dim iCount As Int32 = 0
-        Dim iTotalRecords As Int32 = lvwNotes.Items.Count
+        Dim iTotalRecords As Int32 = lvwItems.Items.Count
         Dim iResult As Int32
 
         If System.IO.File.Exists(sFilePath) Then
@@ -954,8 +954,8 @@ Public Class MainForm
         size = FontSize.Medium, 11, _
         size = FontSize.Large, 13), Single)
 
-        Dim newFont As New System.Drawing.Font(lvwNotes.Font.Name, f, System.Drawing.FontStyle.Regular)
-        lvwNotes.Font = newFont
+        Dim newFont As New System.Drawing.Font(lvwItems.Font.Name, f, System.Drawing.FontStyle.Regular)
+        lvwItems.Font = newFont
         miFontSize = size
     End Sub
 
@@ -975,7 +975,7 @@ Public Class MainForm
                 If myForm.FilePath <> String.Empty Then
                     msCurrentDataFile = myForm.FilePath
                     appData = New ApplicationData(msCurrentDataFile)
-                    lvwNotes.Items.Clear()
+                    lvwItems.Items.Clear()
                     ' The new data holds no rows yet, so zero counts are shown without querying.
                     DisplayLabel(0)
                     SetFormCaption()
@@ -985,7 +985,7 @@ Public Class MainForm
             End Try
         End If
         EnableMenus()
-        lvwNotes.Focus()
+        lvwItems.Focus()
 
     End Sub
 
@@ -1010,7 +1010,7 @@ Public Class MainForm
                 msCurrentDataFile = myForm.FilePath
                 SetFormCaption()
             End If
-            lvwNotes.Focus()
+            lvwItems.Focus()
         Catch ex As Exception
             MessageBox.Show("Error in saving file! " & ex.Message, AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         End Try
@@ -1027,14 +1027,14 @@ Public Class MainForm
 
     End Sub
 
-    Private Sub lvwNotes_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvwNotes.KeyUp
+    Private Sub lvwItems_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles lvwItems.KeyUp
     End Sub
 
-    Private Sub lvwNotes_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwNotes.SelectedIndexChanged
+    Private Sub lvwItems_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwItems.SelectedIndexChanged
         'if there are no other items available to select from focused index
-        If lvwNotes.Items.Count > 0 Then
+        If lvwItems.Items.Count > 0 Then
             Try
-                If Not IsNothing(lvwNotes.FocusedItem) Then
+                If Not IsNothing(lvwItems.FocusedItem) Then
                     ChangeMenuText()
                 End If
             Catch ex As ArgumentOutOfRangeException
@@ -1046,7 +1046,7 @@ Public Class MainForm
 
 
     Private Sub EditItem()
-        If IsNothing(lvwNotes.FocusedItem) Then
+        If IsNothing(lvwItems.FocusedItem) Then
             Exit Sub
         End If
         Dim myForm As New EditForm(Me)
@@ -1064,7 +1064,7 @@ Public Class MainForm
             If result = Windows.Forms.DialogResult.Yes Then
                 Dim iKey As Int32
 
-                iKey = CInt(lvwNotes.FocusedItem.SubItems(6).Text)
+                iKey = CInt(lvwItems.FocusedItem.SubItems(6).Text)
                 If appData.Edit(iKey, myForm.TxtDesc.Text, CType(myForm.TxtQty.Text, Decimal), myForm.TxtUnit.Text, myForm.ChkActive.Checked, CType(myForm.CboPriority.SelectedIndex, Int16), myForm.TxtNotes.Text, True) Then
                     EditListItem(myForm, iKey)
                     DisplayLabel(-1)
@@ -1087,14 +1087,14 @@ Public Class MainForm
         Try
             System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
-            If Not IsNothing(lvwNotes.FocusedItem) Then
+            If Not IsNothing(lvwItems.FocusedItem) Then
 
-                myForm.LblDesc.Text = lvwNotes.FocusedItem.Text
-                myForm.LblQty.Text = lvwNotes.FocusedItem.SubItems(1).Text
-                myForm.LblUnit.Text = lvwNotes.FocusedItem.SubItems(2).Text
-                myForm.LblPriority.Text = GetPriority(CType(Val(lvwNotes.FocusedItem.SubItems(5).Text), Priority))
-                myForm.TxtNotes.Text = lvwNotes.FocusedItem.SubItems(3).Text
-                myForm.ChkActive.Checked = CBool(lvwNotes.FocusedItem.SubItems(4).Text)
+                myForm.LblDesc.Text = lvwItems.FocusedItem.Text
+                myForm.LblQty.Text = lvwItems.FocusedItem.SubItems(1).Text
+                myForm.LblUnit.Text = lvwItems.FocusedItem.SubItems(2).Text
+                myForm.LblPriority.Text = GetPriority(CType(Val(lvwItems.FocusedItem.SubItems(5).Text), Priority))
+                myForm.TxtNotes.Text = lvwItems.FocusedItem.SubItems(3).Text
+                myForm.ChkActive.Checked = CBool(lvwItems.FocusedItem.SubItems(4).Text)
 
                 Dim result As DialogResult
 
@@ -1105,7 +1105,7 @@ Public Class MainForm
                     myForm.Close()
                     EditItem()
                 Else
-                    If CBool(lvwNotes.FocusedItem.SubItems(4).Text) <> myForm.ChkActive.Checked Then
+                    If CBool(lvwItems.FocusedItem.SubItems(4).Text) <> myForm.ChkActive.Checked Then
                         ModifyActiveField()
                     End If
                     myForm.Close()
@@ -1113,7 +1113,7 @@ Public Class MainForm
             End If
 
             System.Windows.Forms.Cursor.Current = Cursors.Default
-            lvwNotes.Focus()
+            lvwItems.Focus()
 
         Catch ex As Exception
         End Try
@@ -1146,7 +1146,7 @@ Public Class MainForm
                 End Try
             End If
 
-            lvwNotes.Focus()
+            lvwItems.Focus()
 
         Catch ex As Exception
         End Try
@@ -1161,7 +1161,7 @@ Public Class MainForm
         Dim bMenuEnable As Boolean = False
 
         Try
-            If lvwNotes.Items.Count > 0 Then
+            If lvwItems.Items.Count > 0 Then
                 bMenuEnable = True
             End If
 
@@ -1173,7 +1173,7 @@ Public Class MainForm
 
             iCount = appData.GetCount()
 
-            If lvwNotes.Items.Count = 0 Then
+            If lvwItems.Items.Count = 0 Then
                 If iCount > 0 Then
                     bMenuEnable = True
                 End If
@@ -1206,7 +1206,7 @@ Public Class MainForm
             MnuLoadMaster.Enabled = bMenuEnable
 
             If bMenuEnable Then
-                If lvwNotes.Items.Count = 0 Then
+                If lvwItems.Items.Count = 0 Then
                     bMenuEnable = False
                 End If
             End If
@@ -1249,16 +1249,16 @@ Public Class MainForm
     End Sub
 
     Private Sub ModifyActiveField()
-        If IsNothing(lvwNotes.FocusedItem) Then Exit Sub
+        If IsNothing(lvwItems.FocusedItem) Then Exit Sub
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
         Try
             Dim iKey As Int32
             Dim bResult As Boolean, sOperation As String
 
-            iKey = CInt(lvwNotes.FocusedItem.SubItems(6).Text)
+            iKey = CInt(lvwItems.FocusedItem.SubItems(6).Text)
 
-            If CBool(lvwNotes.FocusedItem.SubItems(4).Text) Then
+            If CBool(lvwItems.FocusedItem.SubItems(4).Text) Then
                 sOperation = "complete"
 
                 bResult = appData.Edit(iKey, False, True)
@@ -1273,22 +1273,22 @@ Public Class MainForm
                 ' icon and text are updated, and focus moves to the next row so repeated presses
                 ' work down the list.
                 If (sOperation = "complete" And miShowType = ShowType.Active) Or (sOperation = "activate" And miShowType = ShowType.Completed) Then
-                    lvwNotes.Items.Remove(lvwNotes.FocusedItem)
+                    lvwItems.Items.Remove(lvwItems.FocusedItem)
                 Else
                     If sOperation = "complete" Then
-                        If mbUseIcons Then lvwNotes.FocusedItem.ImageIndex = miCompletedIcon
-                        lvwNotes.FocusedItem.SubItems(4).Text = "False"
+                        If mbUseIcons Then lvwItems.FocusedItem.ImageIndex = miCompletedIcon
+                        lvwItems.FocusedItem.SubItems(4).Text = "False"
                     Else
-                        If mbUseIcons Then lvwNotes.FocusedItem.ImageIndex = CType(lvwNotes.FocusedItem.SubItems(5).Text, Int32)
-                        lvwNotes.FocusedItem.SubItems(4).Text = "True"
+                        If mbUseIcons Then lvwItems.FocusedItem.ImageIndex = CType(lvwItems.FocusedItem.SubItems(5).Text, Int32)
+                        lvwItems.FocusedItem.SubItems(4).Text = "True"
                     End If
 
-                    Dim iIndex As Int32 = lvwNotes.FocusedItem.Index
+                    Dim iIndex As Int32 = lvwItems.FocusedItem.Index
 
-                    If iIndex < lvwNotes.Items.Count - 1 Then
-                        lvwNotes.FocusedItem.Selected = False
-                        lvwNotes.Items(iIndex + 1).Focused = True
-                        lvwNotes.EnsureVisible(iIndex + 1)
+                    If iIndex < lvwItems.Items.Count - 1 Then
+                        lvwItems.FocusedItem.Selected = False
+                        lvwItems.Items(iIndex + 1).Focused = True
+                        lvwItems.EnsureVisible(iIndex + 1)
                     End If
 
                     ChangeMenuText()
@@ -1315,9 +1315,9 @@ Public Class MainForm
     ''' </summary>
     Private Sub ChangeMenuText()
         Try
-            If lvwNotes.Items.Count > 0 Then
-                If Not IsNothing(lvwNotes.FocusedItem) Then
-                    If CBool(lvwNotes.FocusedItem.SubItems(4).Text) Then
+            If lvwItems.Items.Count > 0 Then
+                If Not IsNothing(lvwItems.FocusedItem) Then
+                    If CBool(lvwItems.FocusedItem.SubItems(4).Text) Then
                         mnuComplete.Text = "Complete"
                     Else
                         mnuComplete.Text = "Activate"
@@ -1621,8 +1621,8 @@ Public Class MainForm
         Dim bDupResult As Boolean
         Dim iID As Int32
 
-        If IsNothing(lvwNotes.FocusedItem) Then Exit Sub
-        iID = CType(lvwNotes.FocusedItem.SubItems(6).Text, Int32)
+        If IsNothing(lvwItems.FocusedItem) Then Exit Sub
+        iID = CType(lvwItems.FocusedItem.SubItems(6).Text, Int32)
         drCurrent = appData.GetRow(iID)
         bDupResult = IsDuplicate(appFavorites.DataSet, drCurrent)
 
@@ -1679,7 +1679,7 @@ Public Class MainForm
                 ' the Completed view every row shown was just deleted.
                 If miShowType <> ShowType.Active Then
                     If miShowType = ShowType.Completed Then
-                        lvwNotes.Items.Clear()
+                        lvwItems.Items.Clear()
                     Else
                         PopulateListView(False)
                     End If
@@ -1737,7 +1737,7 @@ Public Class MainForm
 
                     DisplayLabel(-1)
                     EnableMenus()
-                    lvwNotes.Focus()
+                    lvwItems.Focus()
                 End If
             Catch ex As Exception
                 MessageBox.Show(ex.Message, AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

@@ -62,7 +62,7 @@ Public Class FavoritesTests
             Sub()
                 Assert.Equal("ShoppingList - Favorites", App.Text)
                 Assert.False(App.mnuAddFromFavorites.Enabled)
-                App.lvwNotes.Columns(0).Width = 90
+                App.lvwItems.Columns(0).Width = 90
             End Sub,
             Sub() App.mnuMenuExit.PerformClick())
         Assert.Equal(Folder & "\Test.spl", GetSetting("DataFilePath"))

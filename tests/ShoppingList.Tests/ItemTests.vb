@@ -119,7 +119,7 @@ Public Class ItemTests
             End Sub,
             Sub()
                 Assert.Equal("Active:1", App.LblActive.Text)
-                Assert.Equal("True", App.lvwNotes.Items(0).SubItems(4).Text)
+                Assert.Equal("True", App.lvwItems.Items(0).SubItems(4).Text)
             End Sub,
             Sub() App.Close())
     End Sub
@@ -154,11 +154,11 @@ Public Class ItemTests
         NewList("Milk|2|l|2|True", "Eggs|6||1|True", "Bread|1||0|True")
         Run(Sub()
                 Press(Keys.Up)
-                Assert.Equal("Bread", App.lvwNotes.FocusedItem.Text)
+                Assert.Equal("Bread", App.lvwItems.FocusedItem.Text)
                 Press(Keys.Left)
-                Assert.Equal("Milk", App.lvwNotes.FocusedItem.Text)
+                Assert.Equal("Milk", App.lvwItems.FocusedItem.Text)
                 Press(Keys.Right)
-                Assert.Equal("Bread", App.lvwNotes.FocusedItem.Text)
+                Assert.Equal("Bread", App.lvwItems.FocusedItem.Text)
                 Press(Keys.Down)
                 App.MnuAddSelectedToFavorites.PerformClick()
                 Press(Keys.Enter)

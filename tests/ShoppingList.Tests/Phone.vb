@@ -69,12 +69,12 @@ Friend Module Phone
 
     ''' <summary>The rows shown, as "description qty unit".</summary>
     Friend Function Rows() As String()
-        Return App.lvwNotes.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text & " " & i.SubItems(2).Text).ToArray
+        Return App.lvwItems.Items.Cast(Of ListViewItem).Select(Function(i) i.Text & " " & i.SubItems(1).Text & " " & i.SubItems(2).Text).ToArray
     End Function
 
     ''' <summary>A key pressed on the list.</summary>
     Friend Sub Press(ByVal key As Keys)
-        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(App.lvwNotes, New Object() {New KeyEventArgs(key)})
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(App.lvwItems, New Object() {New KeyEventArgs(key)})
     End Sub
 
     ''' <summary>After a failure, closes the form on top, one a tick, until the program ends.</summary>

@@ -37,9 +37,9 @@ Public Class SmsTests
             End Sub,
             Sub()
                 Assert.Equal({"fresh bread 1 ", "milk 2 l"}, Rows())
-                Assert.Equal({"1", "2"}, App.lvwNotes.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
-                Assert.StartsWith("Added from SMS sent by Anna on ", App.lvwNotes.Items(0).SubItems(3).Text)
-                Assert.Equal(4, App.lvwNotes.Items(0).ImageIndex)
+                Assert.Equal({"1", "2"}, App.lvwItems.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+                Assert.StartsWith("Added from SMS sent by Anna on ", App.lvwItems.Items(0).SubItems(3).Text)
+                Assert.Equal(4, App.lvwItems.Items(0).ImageIndex)
                 Assert.Equal("Total: 2", App.LblTotal.Text)
                 Assert.True(File.Exists(sAnna & ".read"))
                 Assert.True(File.Exists(sOther))
@@ -89,7 +89,7 @@ Public Class SmsTests
             End Sub,
             Sub()
                 Assert.Equal({"milk 1 ", "soap 1 ", "green tea 2 box", "rice 1 kg"}, Rows())
-                Assert.Equal({"1", "2", "2", "1"}, App.lvwNotes.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
+                Assert.Equal({"1", "2", "2", "1"}, App.lvwItems.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(5).Text))
             End Sub,
             Sub() App.Close())
     End Sub

@@ -7,7 +7,7 @@ Public Class StartTests
         Run(Sub()
                 Assert.Equal("ShoppingList - Test", App.Text)
                 Assert.Equal(5, App.ImageList1.Images.Count)
-                Assert.Equal({100, 50, 60}, App.lvwNotes.Columns.Cast(Of ColumnHeader).Take(3).Select(Function(c) c.Width))
+                Assert.Equal({100, 50, 60}, App.lvwItems.Columns.Cast(Of ColumnHeader).Take(3).Select(Function(c) c.Width))
                 Assert.Equal({"Milk 2 l", "Bread 1 "}, Rows())
                 Assert.Equal("Active:1", App.LblActive.Text)
                 Assert.Equal("Total: 2", App.LblTotal.Text)
@@ -92,7 +92,7 @@ Public Class StartTests
             End Sub,
             Sub()
                 Assert.Equal({"Bread 1 ", "Apples 1 kg", "Milk 2 l"}, Rows())
-                Assert.Equal(13, App.lvwNotes.Font.Size)
+                Assert.Equal(13, App.lvwItems.Font.Size)
             End Sub,
             Sub() App.mnuMenuExit.PerformClick()}
         Run(steps)
