@@ -249,19 +249,18 @@ Public Class MainForm
     Private Sub MainForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         Try
             Dim iSubKey As Int32 = RegEdit.RegistryOpenKey(RegSettingsPath)
-            Dim result As Boolean
 
             ' While Favorites is open, the list opened before it is stored instead. The next start
             ' therefore reopens the shopping list, not Favorites.
             If msCurrentDataFile = gsMasterDataFile Then
-                result = RegEdit.RegistrySetValue(iSubKey, "DataFilePath", msLastOpenedDataFile)
+                RegEdit.RegistrySetValue(iSubKey, "DataFilePath", msLastOpenedDataFile)
             Else
-                result = RegEdit.RegistrySetValue(iSubKey, "DataFilePath", msCurrentDataFile)
+                RegEdit.RegistrySetValue(iSubKey, "DataFilePath", msCurrentDataFile)
             End If
 
             ' Widths are stored as three zero-padded numbers joined by ":", for example
             ' "104:055:069". MainForm_Load splits on ":" and reads the first three parts.
-            result = RegEdit.RegistrySetValue(iSubKey, "ColWidth", String.Format("{0:000}:{1:000}:{2:000}", lvwItems.Columns(0).Width, lvwItems.Columns(1).Width, lvwItems.Columns(2).Width))
+            RegEdit.RegistrySetValue(iSubKey, "ColWidth", String.Format("{0:000}:{1:000}:{2:000}", lvwItems.Columns(0).Width, lvwItems.Columns(1).Width, lvwItems.Columns(2).Width))
 
         Catch ex As Exception
         End Try
@@ -1763,12 +1762,11 @@ Public Class MainForm
 
     Private Sub ModifyAllActiveFields(ByVal sOperation As String)
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        Dim bResult As Boolean
         Try
             If sOperation = "complete" Then
-                bResult = appData.ActivateAll(False, False)
+                appData.ActivateAll(False, False)
             Else
-                bResult = appData.ActivateAll(True, False)
+                appData.ActivateAll(True, False)
             End If
 
             appData.SaveFile()
