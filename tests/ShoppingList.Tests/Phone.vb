@@ -113,6 +113,9 @@ Friend Module Phone
         Dim failure As Exception = Nothing
         Dim idle As Integer = 0
         Dim posted As Boolean = False
+        ' MainForm is visible while its Load still fills the list; dialogs that Load opens come on top.
+        Dim shown As Boolean = False
+        AddHandler App.Shown, Sub() shown = True
         Dim seen As New List(Of Form)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
@@ -123,7 +126,7 @@ Friend Module Phone
                                        Quit()
                                        Exit Sub
                                    End If
-                                   If posted OrElse Waiting OrElse Top() Is Nothing Then Exit Sub
+                                   If posted OrElse Waiting OrElse Top() Is Nothing OrElse (Top() Is App And Not shown) Then Exit Sub
                                    If queue.Count = 0 And idle < 50 Then Exit Sub
                                    If queue.Count = 0 Then
                                        failure = New Exception("Left open: " & Top().Text)
